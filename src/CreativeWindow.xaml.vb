@@ -1,0 +1,13 @@
+Imports System.Windows
+Imports System.Windows.Media.Animation
+
+Public Class CreativeWindow
+    Private closeCompleted As Boolean = False
+
+    ''' <summary>
+    ''' Releasing the left button anywhere over the window closes it.
+    ''' </summary>
+    Private Sub Window_MouseLeftButtonUp(sender As Object, e As Input.MouseButtonEventArgs) Handles Window.MouseLeftButtonUp
+        Close()
+    End Sub
+End Class
