@@ -225,6 +225,67 @@ Partial Public Class pageCalendar
 
     End Sub
 
+    Private Sub UcitajTjedan()
+
+        Try
+
+            ' The table and both arrays are rebuilt, so entries of the week shown before cannot
+            ' remain.
+            ObrisiTablicuTjedan()
+
+            ' Ponedjeljak prikazanog tjedna: the Monday of this week, moved by OffsetTjedan weeks.
+            Dim DateStart As Date = DateAdd(DateInterval.Day, 1 - Weekday(Today, FirstDayOfWeek.Monday) + 7 * OffsetTjedan, Today)
+            Dim DateEnd As Date = DateAdd(DateInterval.Day, 6, DateStart)
+
+            ' Column d is the day d - 1 after Monday; its header shows the date under the day's
+            ' name, and MatricaDatuma holds that day at each hour.
+            For d = 1 To 7
+                Dim Dan As Date = DateAdd(DateInterval.Day, d - 1, DateStart)
+                WeekViewGrid.Columns(d).Header = WeekViewData.Columns(d).ColumnName & vbNewLine & Format(Dan, "dd.MM.yyyy")
+                For h = 0 To 23
+                    MatricaDatuma(d, h) = DateAdd(DateInterval.Hour, h, Dan)
+                Next
+            Next
+
+            ' Appointments by start_time ("a") and tasks by start_date ("t"), read as vrijeme.
+            Dim Upiti(,) As String = {{"SELECT id, subject, start_time AS vrijeme FROM appointments WHERE start_time BETWEEN @DateStart AND @DateEnd ORDER BY start_time", "a"},
+                                      {"SELECT id, subject, start_date AS vrijeme FROM tasks WHERE start_date BETWEEN @DateStart AND @DateEnd ORDER BY start_date", "t"}}
+
+            For u = 0 To 1
+                Dim sqlDT As New DataTable
+                Dim sqlDA As New SqlCeDataAdapter
+                Dim sqlCmd As New SqlCeCommand
+                sqlCmd.CommandText = Upiti(u, 0)
+                sqlCmd.Parameters.AddWithValue("@DateStart", Format(DateStart, "yyyy-MM-dd 00:00"))
+                sqlCmd.Parameters.AddWithValue("@DateEnd", Format(DateEnd, "yyyy-MM-dd 23:59"))
+                sqlCmd.Connection = modDatabase.sqlconn
+                sqlDA.SelectCommand = sqlCmd
+                sqlDA.Fill(sqlDT)
+
+                For x = 0 To sqlDT.Rows.Count - 1
+                    ' Row is the hour and column the day after Monday plus one, e.g. Wednesday
+                    ' 14:30 goes to row 14, column 3 (Wed).
+                    Dim Vrijeme As Date = sqlDT.Rows(x).Item("vrijeme")
+                    Dim IntRedak As Integer = Vrijeme.Hour
+                    Dim IntStupac As Integer = DateDiff(DateInterval.Day, DateStart, Vrijeme.Date) + 1
+
+                    ' The first entry of a cell is the one that a double-click opens; several
+                    ' subjects in one cell are joined with ", ".
+                    If Matrica(IntStupac, IntRedak) = "" Then
+                        Matrica(IntStupac, IntRedak) = sqlDT.Rows(x).Item("id").ToString & "," & Upiti(u, 1)
+                        WeekViewData.Rows(IntRedak)(IntStupac) = sqlDT.Rows(x).Item("subject").ToString
+                    Else
+                        WeekViewData.Rows(IntRedak)(IntStupac) = WeekViewData.Rows(IntRedak)(IntStupac) & ", " & sqlDT.Rows(x).Item("subject").ToString
+                    End If
+                Next
+            Next
+
+        Catch ex As Exception
+            MsgBox(ex.ToString & vbCrLf & ex.StackTrace)
+        End Try
+
+    End Sub
+
     Private Sub UcitajMjesec()
 
         Try
@@ -649,12 +710,9 @@ Partial Public Class pageCalendar
         Dim datumGod As Integer = CInt(Right(MonthViewData.Rows(intRed).Item(0).ToString, 4))
         Dim datumMje As Integer = CInt(Mid(MonthViewData.Rows(intRed).Item(0).ToString, 4, 2))
         Dim datumDan As Integer = CInt(Left(MonthViewData.Rows(intRed).Item(0).ToString, 2))
-        Dim USCultureInfo As New System.Globalization.CultureInfo("hr-HR")
-        Dim intTjednoj As Integer = USCultureInfo.Calendar.GetWeekOfYear(DateSerial(datumGod, datumMje, datumDan), CalendarWeekRule.FirstDay, DayOfWeek.Monday)
-        Dim inttrentonTjedan As Integer = USCultureInfo.Calendar.GetWeekOfYear(Now(), CalendarWeekRule.FirstDay, DayOfWeek.Monday)
-        ' Week numbers use a Monday week start, with week 1 being the week that holds 1 January.
-        ' For example, target week 12 against current week 10 gives offset 2.
-        OffsetTjedan = intTjednoj - inttrentonTjedan
+        ' Counts the weeks from this week's Monday to the Monday of the clicked day's week, as
+        ' UcitajTjedan counts them: on 15 Dec 2026, 5 Jan 2027 gives offset 3.
+        OffsetTjedan = DateDiff(DateInterval.WeekOfYear, Today, DateSerial(datumGod, datumMje, datumDan), FirstDayOfWeek.Monday)
         WeekViewClick()
         Exit Sub
 
