@@ -115,9 +115,9 @@ Partial Public Class pageEditNote
 
             SavedNotice.Content = "Successfully saved!"
 
-            ' Only the -1 marker picks up the new id. Later saves then take the UPDATE branch
-            ' and rewrite the same row instead of inserting another.
-            If CDbl(NoteID) = -1 Then
+            ' A new note (an id not above zero) picks up the new id. Later saves then take the
+            ' UPDATE branch and rewrite the same row instead of inserting another.
+            If CDbl(NoteID) <= 0 Then
                 NoteID = GetLastID("Notes")
             End If
 

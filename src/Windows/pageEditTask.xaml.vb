@@ -92,7 +92,7 @@ Public Class pageEditTask
         adapter.SelectCommand = command
         adapter.Fill(dataStatus)
         If dataStatus.Rows.Count = 0 Then
-            cboStatus.ItemsSource = "{Null}"
+            cboStatus.ItemsSource = Nothing
         Else
             cboStatus.ItemsSource = dataStatus.DefaultView
             ' Index 0 stays selected when a loaded task's status id matches none of these rows.
@@ -230,7 +230,7 @@ Public Class pageEditTask
 
             ' After an insert the new row id is fetched, so the next save updates this row instead
             ' of inserting a duplicate.
-            If EntryID = -1 Then
+            If EntryID <= 0 Then
                 EntryID = modDatabase.GetLastID("Tasks")
             End If
 
