@@ -81,10 +81,10 @@ Public Class pageSearch
             Dim sqldatadapter As New SqlCeDataAdapter
             Dim sqlcmd As New SqlCeCommand
 
-            ' DateSerial drops the time of day, so both bounds are midnight of the picked days.
-            ' BETWEEN includes both ends.
+            ' DateSerial drops the time of day: the range runs from midnight of the from day to
+            ' the last second of the to day. BETWEEN includes both ends.
             sqlcmd.Parameters.Add(New SqlCeParameter("@from_date", SqlDbType.DateTime)).Value = DateSerial(dtpFromDate.SelectedDate.Value.Year, dtpFromDate.SelectedDate.Value.Month, dtpFromDate.SelectedDate.Value.Day)
-            sqlcmd.Parameters.Add(New SqlCeParameter("@to_date", SqlDbType.DateTime)).Value = DateSerial(dtpToDate.SelectedDate.Value.Year, dtpToDate.SelectedDate.Value.Month, dtpToDate.SelectedDate.Value.Day)
+            sqlcmd.Parameters.Add(New SqlCeParameter("@to_date", SqlDbType.DateTime)).Value = DateSerial(dtpToDate.SelectedDate.Value.Year, dtpToDate.SelectedDate.Value.Month, dtpToDate.SelectedDate.Value.Day).AddDays(1).AddSeconds(-1)
             ' The text sits between % wildcards. An empty box matches every row whose subject or
             ' note is not null. A % or _ typed by the user acts as a wildcard too.
             sqlcmd.Parameters.AddWithValue("@search", "%" & txtContaining.Text & "%")
@@ -132,7 +132,7 @@ Public Class pageSearch
             Dim sqlcmd As New SqlCeCommand
 
             sqlcmd.Parameters.Add(New SqlCeParameter("@from_date", SqlDbType.DateTime)).Value = DateSerial(dtpFromDate.SelectedDate.Value.Year, dtpFromDate.SelectedDate.Value.Month, dtpFromDate.SelectedDate.Value.Day)
-            sqlcmd.Parameters.Add(New SqlCeParameter("@to_date", SqlDbType.DateTime)).Value = DateSerial(dtpToDate.SelectedDate.Value.Year, dtpToDate.SelectedDate.Value.Month, dtpToDate.SelectedDate.Value.Day)
+            sqlcmd.Parameters.Add(New SqlCeParameter("@to_date", SqlDbType.DateTime)).Value = DateSerial(dtpToDate.SelectedDate.Value.Year, dtpToDate.SelectedDate.Value.Month, dtpToDate.SelectedDate.Value.Day).AddDays(1).AddSeconds(-1)
             sqlcmd.Parameters.AddWithValue("@search", "%" & txtContaining.Text & "%")
 
             ' The inner join drops tasks whose status has no matching row in the status table.
