@@ -54,7 +54,7 @@ Public Class pageEditAppointment
                 cboEndTime.Text = Format(DateAdd(DateInterval.Minute, 30, _AppointmentTime), "HH:mm")
 
                 dtpStartDate.SelectedDate = _AppointmentTime
-                dtpEndDate.SelectedDate = _AppointmentTime
+                dtpEndDate.SelectedDate = DateAdd(DateInterval.Minute, 30, _AppointmentTime)
             End If
 
             ' Setting the text boxes above fires their TextChanged handlers, which mark the entry
@@ -190,7 +190,7 @@ Public Class pageEditAppointment
             Me.SavedNotice.Content = "Successfully saved!"
             ' After the first insert, storing the new id sends later saves from this page through
             ' the UPDATE branch instead of inserting again.
-            If EntryID = -1 Then EntryID = GetLastID("Appointments")
+            If EntryID <= 0 Then EntryID = GetLastID("Appointments")
             Return True
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & ex.StackTrace)
@@ -520,7 +520,7 @@ Public Class pageEditAppointment
             End If
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & ex.StackTrace)
-            Return False
+            Return ""
         End Try
     End Function
 
