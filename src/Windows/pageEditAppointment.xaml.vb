@@ -265,106 +265,106 @@ Public Class pageEditAppointment
         ' Hover effects run only when the field is not focused, so moving the mouse away does not
         ' remove the focus glow.
         If sender.IsFocused = False Then
-            Dim fadeInStoryboard As Storyboard = Me.FindResource("TitleGlow")
-            fadeInStoryboard.Begin(txtTitle)
+            Dim GlowStoryboard As Storyboard = Me.FindResource("TitleGlow")
+            GlowStoryboard.Begin(txtTitle)
         End If
     End Sub
 
     Private Sub txtTitle_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles txtTitle.MouseLeave
         If sender.IsFocused = False Then
-            Dim fadeInStoryboard As Storyboard = Me.FindResource("TitleNotGlow")
-            fadeInStoryboard.Begin(sender)
+            Dim GlowStoryboard As Storyboard = Me.FindResource("TitleNotGlow")
+            GlowStoryboard.Begin(sender)
         End If
     End Sub
 
     Private Sub txtTitle_GotFocus(sender As Object, e As System.Windows.RoutedEventArgs) Handles txtTitle.GotFocus
-        Dim fadeInStoryboard As Storyboard = Me.FindResource("TitleGlow")
-        fadeInStoryboard.Begin(sender)
+        Dim GlowStoryboard As Storyboard = Me.FindResource("TitleGlow")
+        GlowStoryboard.Begin(sender)
 
         CurrentFocus = 0
     End Sub
 
     Private Sub txtTitle_LostFocus(sender As Object, e As System.Windows.RoutedEventArgs) Handles txtTitle.LostFocus
-        Dim fadeInStoryboard As Storyboard = Me.FindResource("TitleNotGlow")
-        fadeInStoryboard.Begin(sender)
+        Dim GlowStoryboard As Storyboard = Me.FindResource("TitleNotGlow")
+        GlowStoryboard.Begin(sender)
     End Sub
 
     Private Sub txtNote_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles txtNote.MouseEnter
         If sender.IsFocused = False Then
-            Dim fadeInStoryboard As Storyboard = Me.FindResource("TextGlow")
-            fadeInStoryboard.Begin(txtNote)
+            Dim GlowStoryboard As Storyboard = Me.FindResource("TextGlow")
+            GlowStoryboard.Begin(txtNote)
         End If
     End Sub
 
     Private Sub txtNote_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles txtNote.MouseLeave
         If sender.IsFocused = False Then
-            Dim fadeInStoryboard As Storyboard = Me.FindResource("TextNotGlow")
-            fadeInStoryboard.Begin(sender)
+            Dim GlowStoryboard As Storyboard = Me.FindResource("TextNotGlow")
+            GlowStoryboard.Begin(sender)
         End If
     End Sub
 
     Private Sub txtNote_GotFocus(sender As Object, e As System.Windows.RoutedEventArgs) Handles txtNote.GotFocus
-        Dim fadeInStoryboard As Storyboard = Me.FindResource("TextGlow")
-        fadeInStoryboard.Begin(sender)
+        Dim GlowStoryboard As Storyboard = Me.FindResource("TextGlow")
+        GlowStoryboard.Begin(sender)
 
         CurrentFocus = 1
     End Sub
 
     Private Sub txtNote_LostFocus(sender As Object, e As System.Windows.RoutedEventArgs) Handles txtNote.LostFocus
-        Dim fadeInStoryboard As Storyboard = Me.FindResource("TextNotGlow")
-        fadeInStoryboard.Begin(sender)
+        Dim GlowStoryboard As Storyboard = Me.FindResource("TextNotGlow")
+        GlowStoryboard.Begin(sender)
     End Sub
 
     Private Sub txtLocation_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles txtLocation.MouseEnter
         If sender.IsFocused = False Then
-            Dim fadeInStoryboard As Storyboard = Me.FindResource("txtLocationTextGlow")
-            fadeInStoryboard.Begin(txtLocation)
+            Dim GlowStoryboard As Storyboard = Me.FindResource("txtLocationTextGlow")
+            GlowStoryboard.Begin(txtLocation)
         End If
     End Sub
 
     Private Sub txtLocation_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles txtLocation.MouseLeave
         If sender.IsFocused = False Then
-            Dim fadeInStoryboard As Storyboard = Me.FindResource("txtLocationTextNotGlow")
-            fadeInStoryboard.Begin(sender)
+            Dim GlowStoryboard As Storyboard = Me.FindResource("txtLocationTextNotGlow")
+            GlowStoryboard.Begin(sender)
         End If
     End Sub
 
     Private Sub txtLocation_GotFocus(sender As Object, e As System.Windows.RoutedEventArgs) Handles txtLocation.GotFocus
-        Dim fadeInStoryboard As Storyboard = Me.FindResource("txtLocationTextGlow")
-        fadeInStoryboard.Begin(sender)
+        Dim GlowStoryboard As Storyboard = Me.FindResource("txtLocationTextGlow")
+        GlowStoryboard.Begin(sender)
 
         CurrentFocus = 1
     End Sub
 
     Private Sub txtLocation_LostFocus(sender As Object, e As System.Windows.RoutedEventArgs) Handles txtLocation.LostFocus
-        Dim fadeInStoryboard As Storyboard = Me.FindResource("txtLocationTextNotGlow")
-        fadeInStoryboard.Begin(sender)
+        Dim GlowStoryboard As Storyboard = Me.FindResource("txtLocationTextNotGlow")
+        GlowStoryboard.Begin(sender)
     End Sub
 
     Private Sub dtpStartDate_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles dtpStartDate.MouseEnter
         If sender.IsFocused = False Then
-            Dim fadeInStoryboard As Storyboard = Me.FindResource("dtpStartDateGlow")
-            fadeInStoryboard.Begin(dtpStartDate)
+            Dim GlowStoryboard As Storyboard = Me.FindResource("dtpStartDateGlow")
+            GlowStoryboard.Begin(dtpStartDate)
         End If
     End Sub
 
     Private Sub dtpStartDate_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles dtpStartDate.MouseLeave
         If sender.IsFocused = False Then
-            Dim fadeInStoryboard As Storyboard = Me.FindResource("dtpStartDateNotGlow")
-            fadeInStoryboard.Begin(sender)
+            Dim GlowStoryboard As Storyboard = Me.FindResource("dtpStartDateNotGlow")
+            GlowStoryboard.Begin(sender)
         End If
     End Sub
 
     Private Sub dtpStartDate_GotFocus(sender As Object, e As System.Windows.RoutedEventArgs) Handles dtpStartDate.GotFocus
-        Dim fadeInStoryboard As Storyboard = Me.FindResource("dtpStartDateGlow")
-        fadeInStoryboard.Begin(sender)
+        Dim GlowStoryboard As Storyboard = Me.FindResource("dtpStartDateGlow")
+        GlowStoryboard.Begin(sender)
 
         CurrentFocus = 1
     End Sub
 
     Private Sub dtpStartDate_LostFocus(sender As Object, e As System.Windows.RoutedEventArgs) Handles dtpStartDate.LostFocus
-        Dim fadeInStoryboard As Storyboard = Me.FindResource("dtpStartDateNotGlow")
-        fadeInStoryboard.Begin(sender)
+        Dim GlowStoryboard As Storyboard = Me.FindResource("dtpStartDateNotGlow")
+        GlowStoryboard.Begin(sender)
     End Sub
 
     Private Sub dtpStartDate_SelectedDateChanged(sender As Object, e As System.Windows.Controls.SelectionChangedEventArgs) Handles dtpStartDate.SelectedDateChanged
@@ -376,28 +376,28 @@ Public Class pageEditAppointment
 
     Private Sub dtpEndDate_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles dtpEndDate.MouseEnter
         If sender.IsFocused = False Then
-            Dim fadeInStoryboard As Storyboard = Me.FindResource("dtpEndDateGlow")
-            fadeInStoryboard.Begin(sender)
+            Dim GlowStoryboard As Storyboard = Me.FindResource("dtpEndDateGlow")
+            GlowStoryboard.Begin(sender)
         End If
     End Sub
 
     Private Sub dtpEndDate_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles dtpEndDate.MouseLeave
         If sender.IsFocused = False Then
-            Dim fadeInStoryboard As Storyboard = Me.FindResource("dtpEndDateNotGlow")
-            fadeInStoryboard.Begin(sender)
+            Dim GlowStoryboard As Storyboard = Me.FindResource("dtpEndDateNotGlow")
+            GlowStoryboard.Begin(sender)
         End If
     End Sub
 
     Private Sub dtpEndDate_GotFocus(sender As Object, e As System.Windows.RoutedEventArgs) Handles dtpEndDate.GotFocus
-        Dim fadeInStoryboard As Storyboard = Me.FindResource("dtpEndDateGlow")
-        fadeInStoryboard.Begin(sender)
+        Dim GlowStoryboard As Storyboard = Me.FindResource("dtpEndDateGlow")
+        GlowStoryboard.Begin(sender)
 
         CurrentFocus = 1
     End Sub
 
     Private Sub dtpEndDate_LostFocus(sender As Object, e As System.Windows.RoutedEventArgs) Handles dtpEndDate.LostFocus
-        Dim fadeInStoryboard As Storyboard = Me.FindResource("dtpEndDateNotGlow")
-        fadeInStoryboard.Begin(sender)
+        Dim GlowStoryboard As Storyboard = Me.FindResource("dtpEndDateNotGlow")
+        GlowStoryboard.Begin(sender)
     End Sub
 
     Private Sub dtpEndDate_SelectedDateChanged(sender As Object, e As System.Windows.Controls.SelectionChangedEventArgs) Handles dtpEndDate.SelectedDateChanged
@@ -408,28 +408,28 @@ Public Class pageEditAppointment
 
     Private Sub cboStartTime_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles cboStartTime.MouseEnter
         If sender.IsFocused = False Then
-            Dim fadeInStoryboard As Storyboard = Me.FindResource("cboStartTimeGlow")
-            fadeInStoryboard.Begin(sender)
+            Dim GlowStoryboard As Storyboard = Me.FindResource("cboStartTimeGlow")
+            GlowStoryboard.Begin(sender)
         End If
     End Sub
 
     Private Sub cboStartTime_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles cboStartTime.MouseLeave
         If sender.IsFocused = False Then
-            Dim fadeInStoryboard As Storyboard = Me.FindResource("cboStartTimeNotGlow")
-            fadeInStoryboard.Begin(sender)
+            Dim GlowStoryboard As Storyboard = Me.FindResource("cboStartTimeNotGlow")
+            GlowStoryboard.Begin(sender)
         End If
     End Sub
 
     Private Sub cboStartTime_GotFocus(sender As Object, e As System.Windows.RoutedEventArgs) Handles cboStartTime.GotFocus
-        Dim fadeInStoryboard As Storyboard = Me.FindResource("cboStartTimeGlow")
-        fadeInStoryboard.Begin(sender)
+        Dim GlowStoryboard As Storyboard = Me.FindResource("cboStartTimeGlow")
+        GlowStoryboard.Begin(sender)
 
         CurrentFocus = 1
     End Sub
 
     Private Sub cboStartTime_LostFocus(sender As Object, e As System.Windows.RoutedEventArgs) Handles cboStartTime.LostFocus
-        Dim fadeInStoryboard As Storyboard = Me.FindResource("cboStartTimeNotGlow")
-        fadeInStoryboard.Begin(sender)
+        Dim GlowStoryboard As Storyboard = Me.FindResource("cboStartTimeNotGlow")
+        GlowStoryboard.Begin(sender)
 
         ' Normalises the typed time to "HH:mm" so SaveEntry can slice it, e.g. "9:5" becomes
         ' "09:05". Unparseable text becomes "".
@@ -443,8 +443,8 @@ Public Class pageEditAppointment
 
     Private Sub cboEndTime_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles cboEndTime.MouseEnter
         If sender.IsFocused = False Then
-            Dim fadeInStoryboard As Storyboard = Me.FindResource("cboEndTimeGlow")
-            fadeInStoryboard.Begin(sender)
+            Dim GlowStoryboard As Storyboard = Me.FindResource("cboEndTimeGlow")
+            GlowStoryboard.Begin(sender)
         End If
     End Sub
 
@@ -452,21 +452,21 @@ Public Class pageEditAppointment
         ' An editable ComboBox keeps keyboard focus in its inner text box, so IsFocused on the
         ' ComboBox can be False while the user is typing. IsKeyboardFocusWithin covers that case.
         If sender.IsKeyboardFocusWithin = False Then
-            Dim fadeInStoryboard As Storyboard = Me.FindResource("cboEndTimeNotGlow")
-            fadeInStoryboard.Begin(sender)
+            Dim GlowStoryboard As Storyboard = Me.FindResource("cboEndTimeNotGlow")
+            GlowStoryboard.Begin(sender)
         End If
     End Sub
 
     Private Sub cboEndTime_GotFocus(sender As Object, e As System.Windows.RoutedEventArgs) Handles cboEndTime.GotFocus
-        Dim fadeInStoryboard As Storyboard = Me.FindResource("cboEndTimeGlow")
-        fadeInStoryboard.Begin(sender)
+        Dim GlowStoryboard As Storyboard = Me.FindResource("cboEndTimeGlow")
+        GlowStoryboard.Begin(sender)
 
         CurrentFocus = 1
     End Sub
 
     Private Sub cboEndTime_LostFocus(sender As Object, e As System.Windows.RoutedEventArgs) Handles cboEndTime.LostFocus
-        Dim fadeInStoryboard As Storyboard = Me.FindResource("cboEndTimeNotGlow")
-        fadeInStoryboard.Begin(sender)
+        Dim GlowStoryboard As Storyboard = Me.FindResource("cboEndTimeNotGlow")
+        GlowStoryboard.Begin(sender)
 
         cboEndTime.Text = ReturnTime(cboEndTime.Text)
 
@@ -475,7 +475,7 @@ Public Class pageEditAppointment
         If cboEndTime.Text = "" And cboStartTime.Text <> "" Then cboEndTime.Text = cboStartTime.Text
     End Sub
 
-    Private Sub cboCompleted_KeyDown(sender As Object, e As System.Windows.Input.KeyEventArgs) Handles cboStartTime.KeyDown
+    Private Sub cboStartTime_KeyDown(sender As Object, e As System.Windows.Input.KeyEventArgs) Handles cboStartTime.KeyDown
         ' Swallows every key that IsNum rejects, except Shift+OemPeriod, RightShift and Tab. Tab
         ' has to pass so focus can leave the box and the LostFocus normalisation runs. This
         ' handler is attached to cboStartTime only.

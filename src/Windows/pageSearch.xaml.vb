@@ -42,8 +42,8 @@ Public Class pageSearch
         dtpToDate.SelectedDate = DateAdd(DateInterval.Month, 3, Now)
 
         ' Zooms the page in from 80 % around its centre while fading in, over 0.3 s.
-        Dim Doubleanimation As Storyboard = DirectCast(Me.FindResource("ZoomInAnimation"), Storyboard)
-        Doubleanimation.Begin(Me)
+        Dim ZoomIn As Storyboard = DirectCast(Me.FindResource("ZoomInAnimation"), Storyboard)
+        ZoomIn.Begin(Me)
 
         If Not (txtContaining.Text = "") Then StartSearch()
     End Sub
