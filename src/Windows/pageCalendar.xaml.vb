@@ -119,9 +119,6 @@ Partial Public Class pageCalendar
 
         Try
 
-            Dim intMonth As Integer = Format(DateAdd(DateInterval.Month, OffsetMjesec, DateSerial(Format(Now(), "yyyy"), Format(Now(), "MM"), 1)), "MM")
-            Dim intYear As Integer = Format(DateAdd(DateInterval.Month, OffsetMjesec, DateSerial(Format(Now(), "yyyy"), Format(Now(), "MM"), 1)), "yyyy")
-
             ' Azuriraj matricu za medjuspremanje
             MonthViewData = New DataTable
 
@@ -192,9 +189,6 @@ Partial Public Class pageCalendar
             YearViewGrid.Columns(10).Header = "October" & vbNewLine & Format(Now(), "yyyy") + OffsetGodina & "."
             YearViewGrid.Columns(11).Header = "November" & vbNewLine & Format(Now(), "yyyy") + OffsetGodina & "."
             YearViewGrid.Columns(12).Header = "December" & vbNewLine & Format(Now(), "yyyy") + OffsetGodina & "."
-
-            ' Tako ćemo prisiliti da prepozna američki datumski format yyyy-MM-dd
-            Dim USCultureInfo As New System.Globalization.CultureInfo("en-US")
 
             ' Azuriraj matricu za medjuspremanje
             YearViewData = New DataTable
@@ -307,8 +301,6 @@ Partial Public Class pageCalendar
             ' Tako ćemo prisiliti da prepozna američki datumski format yyyy-MM-dd
             Dim USCultureInfo As New System.Globalization.CultureInfo("en-US")
 
-            Dim strMonthName = USCultureInfo.DateTimeFormat.GetMonthName(intMonth)
-
             ' The month name always comes from en-US, whatever the system culture is.
             MonthViewGrid.Columns(1).Header = StrConv(USCultureInfo.DateTimeFormat.GetMonthName(intMonth), vbProperCase)
 
@@ -319,7 +311,6 @@ Partial Public Class pageCalendar
 
             Dim sqlSelect As String = "SELECT * FROM Appointments WHERE start_time BETWEEN @DateStart AND @DateEnd"
 
-            sqlDT = New DataTable
             Dim sqlDA As New SqlCeDataAdapter
             Dim sqlCmd As New SqlCeCommand
             sqlCmd.CommandText = sqlSelect
@@ -330,9 +321,6 @@ Partial Public Class pageCalendar
             sqlCmd.Connection = modDatabase.sqlconn
             sqlDA.SelectCommand = sqlCmd
             sqlDA.Fill(sqlDT)
-
-            Dim intRow As Integer = -1
-            Dim intCol As Integer = -1
 
             ' MonthDay is stored as "dd.MM.yyyy", e.g. "05.03.2025". MonthMouseDoubleClick parses
             ' it by position, so changing the format breaks drill-down.
@@ -403,7 +391,6 @@ Partial Public Class pageCalendar
 
             Dim sqlSelect As String = "SELECT * FROM Appointments WHERE start_time BETWEEN @DateStart AND @DateEnd"
 
-            sqlDT = New DataTable
             Dim sqlDA As New SqlCeDataAdapter
             Dim sqlCmd As New SqlCeCommand
             sqlCmd.CommandText = sqlSelect

@@ -235,8 +235,6 @@ Public Class pageEditAppointment
             SavedNotice.Background = FindResource("FailedColor")
         End If
 
-        Dim storyboard As New Storyboard
-
         Dim fadeInStoryboard As Storyboard = Me.FindResource("FadeInOutAnimation")
         fadeInStoryboard.Begin(SavedNotice)
         SavedNotice.Visibility = Windows.Visibility.Visible

@@ -161,21 +161,16 @@ Public Class pageEditTask
     Private Function SaveEntry() As Boolean
         Try
             Dim cmd As New SqlCeCommand
-            Dim temp As String
 
             ' Returns before any command is built or run. CheckFields has already set the notice
             ' text.
             If Not CheckFields() Then Return False
-            Dim dCategory As String = ""
-            Dim dSubCategory As String = ""
             Dim dDescription As String = ""
             Dim dStatus As String = "0"
             Dim dComplete As String = "0"
             Dim dNote As String = ""
 
             dDescription = txtTitle.Text
-
-            temp = ""
 
             ' Stores the id of the dataStatus row at the selected index, or 0 when nothing is
             ' selected.
@@ -193,9 +188,6 @@ Public Class pageEditTask
             End If
 
             dNote = txtNote.Text
-
-            Dim tpstr As Date
-            tpstr = Nothing
 
             ' An empty picker is written as NULL.
             If dtpStartDate.Text.ToString <> "" Then
@@ -280,7 +272,6 @@ Public Class pageEditTask
             SavedNotice.Background = CType(FindResource("FailedColor"), SolidColorBrush)
         End If
 
-        Dim NoticeStoryboard As New Storyboard
         Dim FadeAnimation As Storyboard = FindResource("FadeInOutAnimation")
         FadeAnimation.Begin(SavedNotice)
         ' The notice covers the whole page. Clicking it or moving focus away collapses it again.

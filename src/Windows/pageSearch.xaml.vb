@@ -300,8 +300,6 @@ Public Class pageSearch
 
 #Region "Appointments"
     Private Sub lstAppointments_List_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Input.MouseEventArgs)
-        Dim mPos As Point = e.GetPosition(Nothing)
-
         'If the left mouse button is pressed
         If e.LeftButton = Input.MouseButtonState.Pressed Then
             If lstAppointments.SelectedIndex = -1 Then Exit Sub
@@ -342,8 +340,6 @@ Public Class pageSearch
 
 #Region "Tasks"
     Private Sub lstTasks_List_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Input.MouseEventArgs)
-        Dim mPos As Point = e.GetPosition(Nothing)
-
         'If the left mouse button is pressed
         If e.LeftButton = Input.MouseButtonState.Pressed Then
             If lstTasks.SelectedIndex = -1 Then Exit Sub
@@ -376,8 +372,6 @@ Public Class pageSearch
 
 #Region "Notes"
     Private Sub lstNotes_List_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Input.MouseEventArgs)
-        Dim mPos As Point = e.GetPosition(Nothing)
-
         'If the left mouse button is pressed
         If e.LeftButton = Input.MouseButtonState.Pressed Then
             If lstNotes.SelectedIndex = -1 Then Exit Sub

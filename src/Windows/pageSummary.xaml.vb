@@ -315,8 +315,6 @@ Partial Public Class pageSummary
 
     ' ********** APPOINTMENTS *********
     Private Sub lstAppointments_List_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Input.MouseEventArgs)
-        Dim mousepos As Point = e.GetPosition(Nothing)
-
         ' Start drag ?
         If e.LeftButton = Input.MouseButtonState.Pressed Then
             If lstAppointments.SelectedIndex = -1 Then Exit Sub
@@ -364,8 +362,6 @@ Partial Public Class pageSummary
 
     ' ********** TASKS *********
     Private Sub lstTasks_List_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Input.MouseEventArgs)
-        Dim mousepos As Point = e.GetPosition(Nothing)
-
         ' Start drag ?
         If e.LeftButton = Input.MouseButtonState.Pressed Then
             If lstTasks.SelectedIndex = -1 Then Exit Sub
@@ -398,8 +394,6 @@ Partial Public Class pageSummary
 
     ' ********** NOTES *********
     Private Sub lstNotes_List_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Input.MouseEventArgs)
-        Dim mousepos As Point = e.GetPosition(Nothing)
-
         ' Start drag ?
         If e.LeftButton = Input.MouseButtonState.Pressed Then
             If lstNotes.SelectedIndex = -1 Then Exit Sub
