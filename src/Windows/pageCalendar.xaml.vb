@@ -655,7 +655,7 @@ Partial Public Class pageCalendar
 
         ' The row index is the hour and DisplayIndex is the first index into Matrica. The Time
         ' column has no double-click handler, so the column is 1 or more.
-        Dim intRed As Integer = WeekViewGrid.Items.IndexOf(WeekViewGrid.CurrentCell.Item).ToString
+        Dim intRed As Integer = WeekViewGrid.Items.IndexOf(WeekViewGrid.CurrentCell.Item)
         Dim intCol As Integer = WeekViewGrid.SelectedCells(0).Column.DisplayIndex
 
         ' An empty slot opens a new appointment at that hour.
@@ -689,7 +689,7 @@ Partial Public Class pageCalendar
         ' Only a double-click with the left button pressed acts.
         If e.LeftButton = MouseButtonState.Released Then Exit Sub
 
-        Dim intRed As Integer = MonthViewGrid.Items.IndexOf(MonthViewGrid.CurrentCell.Item).ToString
+        Dim intRed As Integer = MonthViewGrid.Items.IndexOf(MonthViewGrid.CurrentCell.Item)
         Dim intCol As Integer = MonthViewGrid.SelectedCells(0).Column.DisplayIndex
 
         ' Positions follow "dd.MM.yyyy": for "05.03.2025" the year is the last 4 characters, the
@@ -710,14 +710,14 @@ Partial Public Class pageCalendar
         ' Only a double-click with the left button pressed acts.
         If e.LeftButton = MouseButtonState.Released Then Exit Sub
 
-        Dim intRed As Integer = YearViewGrid.Items.IndexOf(YearViewGrid.CurrentCell.Item).ToString
+        Dim intRed As Integer = YearViewGrid.Items.IndexOf(YearViewGrid.CurrentCell.Item)
         Dim intCol As Integer = YearViewGrid.SelectedCells(0).Column.DisplayIndex
 
         ' Takes the year from the header tail, e.g. "March" & newline & "2026." gives 2026.
         Dim intYear As Integer = CInt(Left(Right(YearViewGrid.Columns(intCol).Header.ToString, 5), 4))
         ' The column index equals the month, because column 0 is the day column and has no
         ' double-click handler.
-        Dim intMonth As Integer = CInt(intCol)
+        Dim intMonth As Integer = intCol
         Dim IntDay As Integer = CInt(YearViewData.Rows(intRed).Item(0))
         ' DateDiff counts month boundaries from now to the first of the target month, e.g. 20 May
         ' 2025 to 1 March 2026 gives 10.
@@ -738,7 +738,7 @@ Partial Public Class pageCalendar
 
         ' Needs a selected cell, because SelectedCells(0) is read. This is also the context menu
         ' Click handler; VB relaxed delegates let a parameterless Sub handle it.
-        Dim intRed As Integer = WeekViewGrid.Items.IndexOf(WeekViewGrid.CurrentCell.Item).ToString
+        Dim intRed As Integer = WeekViewGrid.Items.IndexOf(WeekViewGrid.CurrentCell.Item)
         Dim intCol As Integer = WeekViewGrid.SelectedCells(0).Column.DisplayIndex
 
         ' -1 marks a new appointment. The slot's date and time come from the same cell in
@@ -754,7 +754,7 @@ Partial Public Class pageCalendar
 
     Private Sub NewTask()
 
-        Dim intRed As Integer = WeekViewGrid.Items.IndexOf(WeekViewGrid.CurrentCell.Item).ToString
+        Dim intRed As Integer = WeekViewGrid.Items.IndexOf(WeekViewGrid.CurrentCell.Item)
         Dim intCol As Integer = WeekViewGrid.SelectedCells(0).Column.DisplayIndex
 
         ' -1 marks a new task, with the slot time taken the same way as for appointments.

@@ -154,13 +154,13 @@ Public Class pageEditAppointment
 
             If cbAllDay.IsChecked = True Then _AllDay = "1" Else _AllDay = "0"
 
-            If dtpStartDate.Text.ToString <> "" Then
+            If dtpStartDate.Text <> "" Then
                 cmd.Parameters.Add(New SqlCeParameter("@start_time", SqlDbType.DateTime)).Value = _StartTime
             Else
                 cmd.Parameters.Add(New SqlCeParameter("@start_time", SqlDbType.DateTime)).Value = DBNull.Value
             End If
 
-            If dtpEndDate.Text.ToString <> "" Then
+            If dtpEndDate.Text <> "" Then
                 cmd.Parameters.Add(New SqlCeParameter("@end_time", SqlDbType.DateTime)).Value = _endTime
             Else
                 cmd.Parameters.Add(New SqlCeParameter("@end_time", SqlDbType.DateTime)).Value = DBNull.Value
@@ -223,7 +223,7 @@ Public Class pageEditAppointment
         Else
             lblCharsLeft.Foreground = New System.Windows.Media.SolidColorBrush(System.Windows.Media.Colors.Black)
         End If
-        lblCharsLeft.Content = CStr(Len(txtNote.Text)) & "/3500"
+        lblCharsLeft.Content = Len(txtNote.Text) & "/3500"
     End Sub
 
     Private Sub SaveClick()
@@ -509,7 +509,7 @@ Public Class pageEditAppointment
 
                 If IsNumeric(tmpTimeLeft) And IsNumeric(tmpTimeRight) Then
                     ' Pads each part to two digits, e.g. "7:30" gives "07:30".
-                    Return Format(Val(tmpTimeLeft), "00") & ":" & Format(Val(tmpTimeRight), "00")
+                    Return Format(tmpTimeLeft, "00") & ":" & Format(tmpTimeRight, "00")
                 Else
                     Return ""
                 End If

@@ -180,22 +180,22 @@ Public Class pageEditTask
                 dStatus = dataStatus.Rows.Item(cboStatus.SelectedIndex)("id")
             End If
 
-            If cboCompleted.Text.ToString = "" Then
+            If cboCompleted.Text = "" Then
                 dComplete = 0
             Else
                 ' Val reads leading digits only, for example "45x" gives 45 and "x" gives 0.
-                dComplete = Val(cboCompleted.Text.ToString)
+                dComplete = Val(cboCompleted.Text)
             End If
 
             dNote = txtNote.Text
 
             ' An empty picker is written as NULL.
-            If dtpStartDate.Text.ToString <> "" Then
+            If dtpStartDate.Text <> "" Then
                 cmd.Parameters.Add(New SqlCeParameter("@start_date", SqlDbType.DateTime)).Value = dtpStartDate.SelectedDate
             Else
                 cmd.Parameters.Add(New SqlCeParameter("@start_date", SqlDbType.DateTime)).Value = DBNull.Value
             End If
-            If dtpEndDate.Text.ToString <> "" Then
+            If dtpEndDate.Text <> "" Then
                 cmd.Parameters.Add(New SqlCeParameter("@end_date", SqlDbType.DateTime)).Value = dtpEndDate.SelectedDate
             Else
                 cmd.Parameters.Add(New SqlCeParameter("@end_date", SqlDbType.DateTime)).Value = DBNull.Value

@@ -441,7 +441,7 @@ Public Class pageSearch
     ''' again itself.
     ''' </summary>
     Private Sub lstAppointments_MouseRightButtonDown(sender As Object, e As MouseButtonEventArgs)
-        DeleteEntryID = CInt(dataAppointments.Rows(lstAppointments.SelectedIndex).Item("id").ToString)
+        DeleteEntryID = CInt(dataAppointments.Rows(lstAppointments.SelectedIndex).Item("id"))
         DeleteEntryType = "Appointment"
     End Sub
 
@@ -459,7 +459,7 @@ Public Class pageSearch
 
     Private Sub mnuDeleteAppointment(sender As Object, e As RoutedEventArgs)
         ' The row is taken from the list's selection at the time the menu item is clicked.
-        DeleteEntryID = CInt(dataAppointments.Rows(lstAppointments.SelectedIndex).Item("id").ToString)
+        DeleteEntryID = CInt(dataAppointments.Rows(lstAppointments.SelectedIndex).Item("id"))
         DeleteEntryType = "Appointment"
 
         DimWindow.Visibility = Visibility.Visible
@@ -468,7 +468,7 @@ Public Class pageSearch
     End Sub
 
     Private Sub mnuDeleteTask(sender As Object, e As RoutedEventArgs)
-        DeleteEntryID = CInt(dataTasks.Rows(lstTasks.SelectedIndex).Item("id").ToString)
+        DeleteEntryID = CInt(dataTasks.Rows(lstTasks.SelectedIndex).Item("id"))
         DeleteEntryType = "Task"
 
         DimWindow.Visibility = Visibility.Visible
@@ -477,7 +477,7 @@ Public Class pageSearch
     End Sub
 
     Private Sub mnuDeleteNote(sender As Object, e As RoutedEventArgs)
-        DeleteEntryID = CInt(dataNotes.Rows(lstNotes.SelectedIndex).Item("id").ToString)
+        DeleteEntryID = CInt(dataNotes.Rows(lstNotes.SelectedIndex).Item("id"))
         DeleteEntryType = "Note"
 
         DimWindow.Visibility = Visibility.Visible

@@ -449,7 +449,7 @@ Partial Public Class pageSummary
 
     ' ********** MENU **********
     Private Sub lstAppointments_MouseRightButtonDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs)
-        DeleteEntryID = dataAppointments.Rows(lstAppointments.SelectedIndex)("id").ToString
+        DeleteEntryID = dataAppointments.Rows(lstAppointments.SelectedIndex)("id")
         DeleteEntryType = "Appointment"
     End Sub
 
@@ -477,7 +477,7 @@ Partial Public Class pageSummary
     Private Sub mnuDeleteAppointment(ByVal sender As Object, ByVal e As RoutedEventArgs)
         ' Without a selection there is no row to read, so the confirmation is not shown.
         If lstAppointments.SelectedIndex = -1 Then Exit Sub
-        DeleteEntryID = dataAppointments.Rows(lstAppointments.SelectedIndex)("id").ToString
+        DeleteEntryID = dataAppointments.Rows(lstAppointments.SelectedIndex)("id")
         DeleteEntryType = "Appointment"
         DimWindow.Visibility = Windows.Visibility.Visible
         ConfirmDropDeleteEntryShadow.Visibility = Windows.Visibility.Visible
@@ -485,7 +485,7 @@ Partial Public Class pageSummary
     End Sub
     Private Sub mnuDeleteTask(ByVal sender As Object, ByVal e As RoutedEventArgs)
         If lstTasks.SelectedIndex = -1 Then Exit Sub
-        DeleteEntryID = dataTasks.Rows(lstTasks.SelectedIndex)("id").ToString
+        DeleteEntryID = dataTasks.Rows(lstTasks.SelectedIndex)("id")
         DeleteEntryType = "Task"
         DimWindow.Visibility = Windows.Visibility.Visible
         ConfirmDropDeleteEntryShadow.Visibility = Windows.Visibility.Visible
@@ -493,7 +493,7 @@ Partial Public Class pageSummary
     End Sub
     Private Sub mnuDeleteNote(ByVal sender As Object, ByVal e As RoutedEventArgs)
         If lstNotes.SelectedIndex = -1 Then Exit Sub
-        DeleteEntryID = dataNotes.Rows(lstNotes.SelectedIndex)("id").ToString
+        DeleteEntryID = dataNotes.Rows(lstNotes.SelectedIndex)("id")
         DeleteEntryType = "Note"
         DimWindow.Visibility = Windows.Visibility.Visible
         ConfirmDropDeleteEntryShadow.Visibility = Windows.Visibility.Visible
